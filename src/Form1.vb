@@ -189,8 +189,8 @@ Public Class Form1
         ' and moved back to its saved location here. A later Show then appears where the designer
         ' placed it.
         If setShowForm Then
-            Me.Visible = False
             Me.ShowInTaskbar = True
+            Me.Visible = False
             Me.Location = defaultPoint
             setShowForm = False
         End If
