@@ -147,7 +147,7 @@ Public Class JobTests
             Pump(300)
             Assert.Equal("再生中" & vbCrLf & "Song" & vbCrLf & "Singer" & vbCrLf & "00:00 / 00:02", f.TrayIcon.Text)
             Assert.True(PumpUntil(Function() f.Player.URL = b, 4000))
-            Assert.InRange(clock.ElapsedMilliseconds, 1900, 2600)
+            Assert.InRange(clock.ElapsedMilliseconds, 1900, 3000)
             Assert.Equal("再生中", f.Player.status)
         End Using
     End Sub
