@@ -624,7 +624,7 @@ Public Class Form1
                 Catch ex As Exception
                     MsgBox("読み込みエラー" + vbCrLf + ex.ToString(), MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, appTitle)
                 End Try
-                reader.Close()
+                If reader IsNot Nothing Then reader.Close()
             End If
         End With
     End Sub
@@ -711,7 +711,7 @@ Public Class Form1
                     Catch ex As Exception
                         MsgBox("読み込みエラー" + vbCrLf + ex.ToString(), MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, appTitle)
                     End Try
-                    reader.Close()
+                    If reader IsNot Nothing Then reader.Close()
 
                 End If
             End If

@@ -46,12 +46,12 @@ Module Harness
     End Function
 
     ''' <summary>
-    ''' Answers the next modal dialog once it shows.
+    ''' Answers the next modal dialog once it shows, or the next with this title.
     ''' </summary>
-    Sub Answer(ByVal action As Action(Of Form))
+    Sub Answer(ByVal action As Action(Of Form), Optional ByVal title As String = Nothing)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso (title Is Nothing OrElse x.Text = title))
                                If d Is Nothing Then Return
                                t.Dispose()
                                action(d)

@@ -66,6 +66,14 @@ Public Class JobTests
             ChooseFiles(m3u)
             f.PlayListOpen.PerformClick()
             Assert.Equal({"a.wav", "b.mp3"}, Items(f))
+            ' A locked file shows the error and leaves the list as it was.
+            f.PlayList.Items.Add("c.wav")
+            Using New FileStream(m3u, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                ChooseFiles(m3u)
+                Answer(Sub(d) Press(d, "OK"), "TaskMusic")
+                f.PlayListOpen.PerformClick()
+            End Using
+            Assert.Equal({"a.wav", "b.mp3", "c.wav"}, Items(f))
         End Using
     End Sub
 
@@ -211,7 +219,14 @@ Public Class JobTests
             Assert.Equal(DragDropEffects.Copy, drag.Effect)
             Raise(f, "OnDragDrop", drag)
             Assert.Equal({inFolder, wav}, Items(f))
-            Raise(f, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {m3u}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+            Dim dropM3u As New DragEventArgs(New DataObject(DataFormats.FileDrop, {m3u}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+            Raise(f, "OnDragDrop", dropM3u)
+            Assert.Equal({"x.wav"}, Items(f))
+            ' A locked .m3u shows the error and leaves the list as it was.
+            Using New FileStream(m3u, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                Answer(Sub(d) Press(d, "OK"), "TaskMusic")
+                Raise(f, "OnDragDrop", dropM3u)
+            End Using
             Assert.Equal({"x.wav"}, Items(f))
         End Using
     End Sub
