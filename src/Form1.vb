@@ -380,10 +380,10 @@ Public Class Form1
 #Region "メニューボタン"
 
     ''' <summary>
-    ''' Win32 message values. &amp;H16 is WM_ENDSESSION, &amp;H112 is WM_SYSCOMMAND, &amp;HF060 is
+    ''' Win32 message values. &amp;H11 is WM_QUERYENDSESSION, &amp;H112 is WM_SYSCOMMAND, &amp;HF060 is
     ''' SC_CLOSE and 16 is WM_CLOSE.
     ''' </summary>
-    Private Const SKIP_COMMAND As Integer = &H16
+    Private Const SKIP_COMMAND As Integer = &H11
     Private Const CMD_Close As Integer = &HF060
 
 #Region "閉じるボタンをﾃﾞｨｻｰﾌﾞﾙ"

@@ -254,6 +254,11 @@ Public Class JobTests
             f.Close()
             Assert.False(f.Visible)
             Assert.False(f.IsDisposed)
+            ' At sign-out Windows sends WM_QUERYENDSESSION and raises Closing, which must not cancel.
+            f.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Message.Create(f.Handle, &H11, IntPtr.Zero, IntPtr.Zero)})
+            Dim closing As New ComponentModel.CancelEventArgs()
+            Raise(f, "OnClosing", closing)
+            Assert.False(closing.Cancel)
         End Using
         Dim quit = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TrayMusic.Tests.exe") & """ quit") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Assert.True(quit.WaitForExit(30000))
