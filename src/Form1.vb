@@ -38,10 +38,9 @@ Public Class Form1
 #Region "再生"
 
     Private Sub MusicPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MusicPlay.Click
-        ' An empty status means no media has been loaded yet. Only then is the list checked for
-        ' emptiness and the index pulled back into range, since items may have been removed since
-        ' the last play.
-        If Player.status = "" Then
+        ' Unless paused, the list is checked for emptiness and the index pulled back into range,
+        ' since items may have been removed since the last play.
+        If Not Player.status Like "*一時停止*" Then
             If PlayList.Items.Count = 0 Then
                 MsgBox("プレイリストにファイルが追加されていません", MsgBoxStyle.Critical, appTitle)
                 Exit Sub
@@ -80,7 +79,8 @@ Public Class Form1
 #Region "次へ"
     Private Sub MusicNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MusicNext.Click
         ' Mod wraps past the last track back to the first. The URL changes but playback starts
-        ' only if the user was playing.
+        ' only if the user was playing. An empty list is left alone.
+        If PlayList.Items.Count = 0 Then Exit Sub
         PlayingIndex = (PlayingIndex + 1) Mod PlayList.Items.Count
         Player.URL = PlayList.Items(PlayingIndex)
         If (PlayerFlag = PlayerPlay) Then
@@ -93,11 +93,13 @@ Public Class Form1
 #Region "前へ"
 
     ''' <summary>
-    ''' Steps back one track, wrapping from the first to the last.
+    ''' Steps back one track, wrapping from the first to the last, or going to the last from past
+    ''' the end after removals. An empty list is left alone.
     ''' </summary>
     Private Sub MusicForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MusicForward.Click
+        If PlayList.Items.Count = 0 Then Exit Sub
         PlayingIndex -= 1
-        If PlayingIndex < 0 Then
+        If PlayingIndex < 0 Or PlayingIndex >= PlayList.Items.Count Then
             PlayingIndex = PlayList.Items.Count - 1
         End If
         Player.URL = PlayList.Items(PlayingIndex)
@@ -339,7 +341,7 @@ Public Class Form1
                 ElseIf PlayerFlag = PlayerStop Then
                     ' Same start rules as MusicPlay_Click, but an empty list is ignored silently
                     ' instead of showing a message.
-                    If Player.status = "" Then
+                    If Not Player.status Like "*一時停止*" Then
                         If PlayList.Items.Count = 0 Then
                             Exit Sub
                         End If

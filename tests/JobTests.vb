@@ -109,7 +109,7 @@ Public Class JobTests
     <Fact>
     Public Sub PlayPauseResumeAndStop()
         Dim a = Track("play/a.wav")
-        Using f = NewForm(a)
+        Using f = NewForm(a, Track("play/b.wav"))
             f.MusicPlay.PerformClick()
             Pump(300)
             Assert.Equal(a, f.Player.URL)
@@ -127,6 +127,12 @@ Public Class JobTests
             Pump(200)
             Assert.Equal("停止", f.Label1.Text)
             Assert.False(f.MusicStop.Enabled)
+            ' After a stop, play goes back to the first track when its own was removed.
+            f.MusicNext.PerformClick()
+            f.PlayList.Items.RemoveAt(1)
+            f.MusicPlay.PerformClick()
+            Assert.Equal(a, f.Player.URL)
+            Assert.Equal("再生中", f.Player.status)
         End Using
     End Sub
 
@@ -143,6 +149,15 @@ Public Class JobTests
             f.MusicNext.PerformClick()
             Assert.Equal(t(1), f.Player.URL)
             Assert.Equal("再生中", f.Player.status)
+            ' From a track removed from the end, previous goes to the last one left; an empty list does nothing.
+            f.MusicNext.PerformClick()
+            f.PlayList.Items.RemoveAt(2) : f.PlayList.Items.RemoveAt(1)
+            f.MusicForward.PerformClick()
+            Assert.Equal(t(0), f.Player.URL)
+            f.PlayList.Items.Clear()
+            f.MusicNext.PerformClick()
+            f.MusicForward.PerformClick()
+            Assert.Equal(t(0), f.Player.URL)
         End Using
     End Sub
 
@@ -178,6 +193,13 @@ Public Class JobTests
             Assert.Equal("再生中", f.Player.status)
             TrayMouse(f, MouseButtons.Middle, 1)
             Assert.Equal(t(0), f.Player.URL)
+            ' From stop, a double click goes back to the first track when its own was removed.
+            TrayMouse(f, MouseButtons.Middle, 1)
+            f.MusicStop.PerformClick()
+            f.PlayList.Items.RemoveAt(2) : f.PlayList.Items.RemoveAt(1)
+            TrayMouse(f, MouseButtons.Left, 2)
+            Assert.Equal(t(0), f.Player.URL)
+            Assert.Equal("再生中", f.Player.status)
         End Using
     End Sub
 
