@@ -282,9 +282,10 @@ Public Class Form1
         End Try
 
         ' A stopped player while PlayerFlag still says play means the track ran out, so this moves
-        ' on. Mod wraps the last track back to the first, e.g. index 4 of 5 items becomes 0. The
-        ' pause handlers change PlayerFlag, so a pause status does not count as an ended track.
-        If Player.status Like "*停止*" And PlayerFlag = PlayerPlay Then
+        ' on. Mod wraps the last track back to the first, e.g. index 4 of 5 items becomes 0. A pause
+        ' status (一時停止, which also holds 停止) does not count as an ended track, even from the
+        ' player's own controls, and an empty list has nothing to move on to.
+        If Player.status Like "*停止*" And Not Player.status Like "*一時停止*" And PlayerFlag = PlayerPlay And PlayList.Items.Count > 0 Then
             PlayingIndex = (PlayingIndex + 1) Mod PlayList.Items.Count
             Player.URL = PlayList.Items(PlayingIndex)
             Player.Ctlcontrols.play()

@@ -172,6 +172,14 @@ Public Class JobTests
             Assert.True(PumpUntil(Function() f.Player.URL = b, 4000))
             Assert.InRange(clock.ElapsedMilliseconds, 1900, 3000)
             Assert.Equal("再生中", f.Player.status)
+            ' A pause from the player's own controls, or a stop with the list emptied, does not move on.
+            f.Player.Ctlcontrols.pause()
+            Raise(f.Timer1, "OnTick", EventArgs.Empty)
+            Assert.Equal(b, f.Player.URL)
+            f.PlayList.Items.Clear()
+            f.Player.Ctlcontrols.stop()
+            Raise(f.Timer1, "OnTick", EventArgs.Empty)
+            Assert.Equal(b, f.Player.URL)
         End Using
     End Sub
 
