@@ -365,10 +365,11 @@ Public Class Form1
             ElseIf e.Clicks = 2 And e.Button = MouseButtons.Middle Then
                 ' A double click first raises a single-click MouseDown that has already advanced
                 ' by one. Stepping back two gives a net step of one, e.g. 2 goes to 3 and then to
-                ' 1. Below 0 it wraps from the end, e.g. 0 goes to 1 and then to the last.
+                ' 1. Below 0 it wraps from the end, e.g. 0 goes to 1 and then to the last. With one
+                ' track, 0 stays 0.
                 PlayingIndex -= 2
                 If PlayingIndex < 0 Then
-                    PlayingIndex += PlayList.Items.Count
+                    PlayingIndex = (PlayingIndex + PlayList.Items.Count * 2) Mod PlayList.Items.Count
                 End If
                 Player.URL = PlayList.Items(PlayingIndex)
                 If (PlayerFlag = PlayerPlay) Then
