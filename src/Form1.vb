@@ -441,14 +441,14 @@ Public Class Form1
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         FolderBrowserDialog.SelectedPath = ""
-        ' The list is cleared before the dialog opens, so this also happens when the user cancels.
-        If Not OpenAddPlayList.Checked Then
-            PlayList.Items.Clear()
-        End If
         FolderBrowserDialog.ShowNewFolderButton = False
         FolderBrowserDialog.Description = "プレイリストに追加するフォルダを選択してください"
         Try
             If FolderBrowserDialog.ShowDialog() = DialogResult.OK Then
+                ' The list is cleared only once a folder is chosen, so a cancel leaves it as it was.
+                If Not OpenAddPlayList.Checked Then
+                    PlayList.Items.Clear()
+                End If
                 Dim t
                 t = FolderBrowserDialog.SelectedPath
                 PlayList.Items.AddRange(GetFilesMostDeep(t, "*.wma"))

@@ -41,6 +41,11 @@ Public Class JobTests
                    End Sub)
             f.MenuItem1.PerformClick()
             Assert.Equal({mp3, wav, subWav}, Items(f))
+            ' Cancel leaves the list as it was, also where the folder would replace it.
+            f.OpenAddPlayList.PerformClick()
+            Answer(Sub(d) Press(d, "Cancel"))
+            f.MenuItem1.PerformClick()
+            Assert.Equal({mp3, wav, subWav}, Items(f))
         End Using
     End Sub
 
