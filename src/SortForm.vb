@@ -26,4 +26,8 @@ Public Class SortForm
         MainForm.Enabled = True
         Me.Visible = False
     End Sub
+
+    Private Sub SortForm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        MainForm.Enabled = True
+    End Sub
 End Class

@@ -279,6 +279,10 @@ Public Class JobTests
             End Using
             Assert.True(f.Enabled)
             Assert.Equal({"a", "b", "c"}, Items(f))
+            ' The dialog's close box enables the window again too.
+            f.Sort.PerformClick()
+            Application.OpenForms.OfType(Of SortForm)().Single().Close()
+            Assert.True(f.Enabled)
         End Using
     End Sub
 
