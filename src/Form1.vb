@@ -384,10 +384,9 @@ Public Class Form1
 #Region "メニューボタン"
 
     ''' <summary>
-    ''' Win32 message values. &amp;H11 is WM_QUERYENDSESSION, &amp;H112 is WM_SYSCOMMAND, &amp;HF060 is
-    ''' SC_CLOSE and 16 is WM_CLOSE.
+    ''' Win32 message values. &amp;H112 is WM_SYSCOMMAND, &amp;HF060 is SC_CLOSE and 16 is WM_CLOSE.
     ''' </summary>
-    Private Const SKIP_COMMAND As Integer = &H11
+    Private Const WM_QUERYENDSESSION As Integer = &H11
     Private Const CMD_Close As Integer = &HF060
 
 #Region "閉じるボタンをﾃﾞｨｻｰﾌﾞﾙ"
@@ -398,11 +397,10 @@ Public Class Form1
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Select Case m.Msg
-            Case SKIP_COMMAND
+            Case WM_QUERYENDSESSION
                 NotClosable = False
             Case &H112
-                Dim isClose As IntPtr = m.WParam
-                Select Case isClose.ToInt32
+                Select Case m.WParam.ToInt32
                     Case CMD_Close
                         NotClosable = True
                 End Select
