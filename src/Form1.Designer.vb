@@ -35,9 +35,9 @@ Partial Class Form1
     Friend WithEvents MusicStop As System.Windows.Forms.MenuItem
     Friend WithEvents MusicNext As System.Windows.Forms.MenuItem
     Friend WithEvents DropData As System.Windows.Forms.ListBox
-    Friend WithEvents MusicForward As System.Windows.Forms.MenuItem
+    Friend WithEvents MusicPrevious As System.Windows.Forms.MenuItem
     Friend WithEvents MenuQuit As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents OpenFolder As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents OpenAddPlayList As System.Windows.Forms.MenuItem
     Friend WithEvents Player As AxWMPLib.AxWindowsMediaPlayer
@@ -76,7 +76,7 @@ Partial Class Form1
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenu()
         Me.MenuOpen = New System.Windows.Forms.MenuItem()
         Me.OpenFile = New System.Windows.Forms.MenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.OpenFolder = New System.Windows.Forms.MenuItem()
         Me.MenuItem2 = New System.Windows.Forms.MenuItem()
         Me.OpenAddPlayList = New System.Windows.Forms.MenuItem()
         Me.MenuPlayList = New System.Windows.Forms.MenuItem()
@@ -100,7 +100,7 @@ Partial Class Form1
         Me.MusicPause = New System.Windows.Forms.MenuItem()
         Me.MusicStop = New System.Windows.Forms.MenuItem()
         Me.MusicNext = New System.Windows.Forms.MenuItem()
-        Me.MusicForward = New System.Windows.Forms.MenuItem()
+        Me.MusicPrevious = New System.Windows.Forms.MenuItem()
         Me.MenuItem9 = New System.Windows.Forms.MenuItem()
         Me.MenuQuit = New System.Windows.Forms.MenuItem()
         Me.Player = New AxWMPLib.AxWindowsMediaPlayer()
@@ -133,12 +133,12 @@ Partial Class Form1
         '
         'ContextMenu1
         '
-        Me.ContextMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuPlayList, Me.MenuVolume, Me.MenuItem3, Me.MusicPlay, Me.MusicPause, Me.MusicStop, Me.MusicNext, Me.MusicForward, Me.MenuItem9, Me.MenuQuit})
+        Me.ContextMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuOpen, Me.MenuPlayList, Me.MenuVolume, Me.MenuItem3, Me.MusicPlay, Me.MusicPause, Me.MusicStop, Me.MusicNext, Me.MusicPrevious, Me.MenuItem9, Me.MenuQuit})
         '
         'MenuOpen
         '
         Me.MenuOpen.Index = 0
-        Me.MenuOpen.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.OpenFile, Me.MenuItem1, Me.MenuItem2, Me.OpenAddPlayList})
+        Me.MenuOpen.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.OpenFile, Me.OpenFolder, Me.MenuItem2, Me.OpenAddPlayList})
         Me.MenuOpen.Text = "開く"
         '
         'OpenFile
@@ -146,10 +146,10 @@ Partial Class Form1
         Me.OpenFile.Index = 0
         Me.OpenFile.Text = "ファイルを開く"
         '
-        'MenuItem1
+        'OpenFolder
         '
-        Me.MenuItem1.Index = 1
-        Me.MenuItem1.Text = "フォルダを開く"
+        Me.OpenFolder.Index = 1
+        Me.OpenFolder.Text = "フォルダを開く"
         '
         'MenuItem2
         '
@@ -270,10 +270,10 @@ Partial Class Form1
         Me.MusicNext.Index = 7
         Me.MusicNext.Text = "次へ"
         '
-        'MusicForward
+        'MusicPrevious
         '
-        Me.MusicForward.Index = 8
-        Me.MusicForward.Text = "前へ"
+        Me.MusicPrevious.Index = 8
+        Me.MusicPrevious.Text = "前へ"
         '
         'MenuItem9
         '

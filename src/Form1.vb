@@ -96,7 +96,7 @@ Public Class Form1
     ''' Steps back one track, wrapping from the first to the last, or going to the last from past
     ''' the end after removals. An empty list is left alone.
     ''' </summary>
-    Private Sub MusicForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MusicForward.Click
+    Private Sub MusicPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MusicPrevious.Click
         If PlayList.Items.Count = 0 Then Exit Sub
         PlayingIndex -= 1
         If PlayingIndex < 0 Or PlayingIndex >= PlayList.Items.Count Then
@@ -437,7 +437,7 @@ Public Class Form1
         OpenAddPlayList.Checked = Not OpenAddPlayList.Checked
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub OpenFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenFolder.Click
         FolderBrowserDialog.SelectedPath = ""
         FolderBrowserDialog.ShowNewFolderButton = False
         FolderBrowserDialog.Description = "プレイリストに追加するフォルダを選択してください"

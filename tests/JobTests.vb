@@ -39,12 +39,12 @@ Public Class JobTests
                        f.FolderBrowserDialog.SelectedPath = Path.GetDirectoryName(wav)
                        Press(d, "OK")
                    End Sub)
-            f.MenuItem1.PerformClick()
+            f.OpenFolder.PerformClick()
             Assert.Equal({mp3, wav, subWav}, Items(f))
             ' Cancel leaves the list as it was, also where the folder would replace it.
             f.OpenAddPlayList.PerformClick()
             Answer(Sub(d) Press(d, "Cancel"))
-            f.MenuItem1.PerformClick()
+            f.OpenFolder.PerformClick()
             Assert.Equal({mp3, wav, subWav}, Items(f))
         End Using
     End Sub
@@ -145,7 +145,7 @@ Public Class JobTests
     Public Sub NextAndPreviousWrapAndPlayOnlyWhilePlaying()
         Dim t = {Track("next/a.wav"), Track("next/b.wav"), Track("next/c.wav")}
         Using f = NewForm(t)
-            f.MusicForward.PerformClick()
+            f.MusicPrevious.PerformClick()
             Assert.Equal(t(2), f.Player.URL)
             Assert.Equal("停止", f.Player.status)
             f.MusicNext.PerformClick()
@@ -157,11 +157,11 @@ Public Class JobTests
             ' From a track removed from the end, previous goes to the last one left; an empty list does nothing.
             f.MusicNext.PerformClick()
             f.PlayList.Items.RemoveAt(2) : f.PlayList.Items.RemoveAt(1)
-            f.MusicForward.PerformClick()
+            f.MusicPrevious.PerformClick()
             Assert.Equal(t(0), f.Player.URL)
             f.PlayList.Items.Clear()
             f.MusicNext.PerformClick()
-            f.MusicForward.PerformClick()
+            f.MusicPrevious.PerformClick()
             Assert.Equal(t(0), f.Player.URL)
         End Using
     End Sub
