@@ -8,7 +8,7 @@ Module Module1
     ''' Returns the root's own matches first, then each subfolder's, depth first.
     ''' </summary>
     Public Function GetFilesMostDeep(ByVal stRootPath As String, ByVal stPattern As String) As String()
-        Dim stDirectories() As String
+        Dim stAllFiles() As String
         Dim stFiles() As String
         Dim stOneFile As String
         Dim stOneDir As String
@@ -30,9 +30,9 @@ Module Module1
         Next stOneDir
 
         ' With no matches Count is 0, so ReDim to -1 yields an empty array rather than Nothing.
-        ReDim stDirectories(output.Count - 1)
-        output.CopyTo(stDirectories, 0)
-        Return stDirectories
+        ReDim stAllFiles(output.Count - 1)
+        output.CopyTo(stAllFiles, 0)
+        Return stAllFiles
     End Function
 
 End Module
