@@ -1,7 +1,7 @@
 ''' <summary>
-''' One test for each job the program offers, through Form1's own menu items, buttons and events.
+''' One test for each feature of the program, through Form1's own menu items, buttons and events.
 ''' </summary>
-Public Class JobTests
+Public Class FeatureTests
 
     <Fact>
     Public Sub StartShowsTheTrayIconAndTheTimerFollowsThePlayer()
